@@ -17,11 +17,12 @@ Public Class Form1
         Dim textBox As TextBox = CType(sender, TextBox)
 
         If sender.Equals(TextBox1) Then
-            ' This replaces the placeholder text but leaves the gray color, which only turns black
-            ' through the GotFocus handler.
+            ' This replaces the placeholder text and turns the box black, as GotFocus does.
             TextBox1.Text = fileNames(0)
+            TextBox1.ForeColor = Color.Black
         ElseIf sender.Equals(TextBox2) Then
             TextBox2.Text = fileNames(0)
+            TextBox2.ForeColor = Color.Black
         ElseIf sender.Equals(TextBox3) Then
             File_Open_as_NotePad(fileNames(0))
         End If
@@ -81,8 +82,8 @@ Public Class Form1
                 Else
 
                 End If
-                ' cod is never cleared in this method. After the first CIRCLE or ARC, every later
-                ' 10/20/30/40 pair is read, whatever entity it belongs to.
+                ' cod is cleared once a row is written, so later 10/20/30/40 pairs wait for the
+                ' next CIRCLE or ARC.
                 If cod >= 1 And j = 0 Then
 
                     ' While j is 0, a numeric line equal to 10, 20, 30 or 40 is taken as a group
@@ -119,6 +120,7 @@ Public Class Form1
                             sy1 = 0
                             sx2 = 0
                             sy2 = 0
+                            cod = 0
                         End If
                     End If
                 End If
@@ -210,6 +212,7 @@ Public Class Form1
                             sw.WriteLine("M98P0101")
                             sx = 0
                             sy = 0
+                            cod = 0
                         End If
                     End If
                 End If
@@ -589,9 +592,8 @@ Public Class Form1
 
             sr.Close()
             sw.Close()
-            ' This opens the file through the shell, with whatever application is associated with
-            ' .txt.
-            System.Diagnostics.Process.Start(tfil)
+            ' This opens the file in Notepad, as Button6 opens its output.
+            File_Open_as_NotePad(tfil)
         Catch ex As Exception
             sr.Close()
             sw.Close()
@@ -653,7 +655,7 @@ Public Class Form1
 
         ' The output gets the DXF name with the template's extension. Existing files are never
         ' overwritten: "name-1", "name-2" and so on are tried until a free name is found.
-        tfil = directoryName + "\" + name + ext
+        tfil = Path.Combine(directoryName, name + ext)
         While System.IO.File.Exists(tfil)
             tfil = Path.Combine(directoryName, String.Format("{0}-{1}{2}", name, newFileCount, ext))
             newFileCount += 1
