@@ -62,11 +62,13 @@ Public Class Form1
 
 
         ' The writer is opened before the reader, so the output file is created or emptied even
-        ' when the source cannot be read. Both are constructed outside the Try.
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+        ' when the source cannot be read. Both are opened in the Try, whose Catch closes them.
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
             While sr.Peek() >= 0
                 Dim str As String
                 str = sr.ReadLine()
@@ -130,8 +132,8 @@ Public Class Form1
             sw.Close()
 
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -150,10 +152,12 @@ Public Class Form1
         tfil = sfil.Remove(sfil.Length - 4) + ".NC"
 
 
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
 
             sw.WriteLine("N0100")
             sw.WriteLine("C003")
@@ -229,8 +233,8 @@ Public Class Form1
             sw.Close()
 
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -261,10 +265,12 @@ Public Class Form1
         tfil = sfil.Remove(sfil.Length - 4) + ".NC"
 
 
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
 
             sw.WriteLine("N0100")
             sw.WriteLine("C003")
@@ -326,8 +332,8 @@ Public Class Form1
             sw.Close()
 
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -392,10 +398,12 @@ Public Class Form1
         tfil = sfil.Remove(sfil.Length - 4) + ".NCD"
 
 
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
             While sr.Peek() >= 0
                 Dim str As String
                 str = sr.ReadLine()
@@ -507,8 +515,8 @@ Public Class Form1
             sw.Close()
 
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -540,10 +548,12 @@ Public Class Form1
         tfil = sfil.Remove(sfil.Length - 4) + "CntPos.txt"
 
 
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
             ' The list shows only the points from this run.
             ListBox1.Items.Clear()
 
@@ -595,8 +605,8 @@ Public Class Form1
             ' This opens the file in Notepad, as Button6 opens its output.
             File_Open_as_NotePad(tfil)
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -661,11 +671,14 @@ Public Class Form1
             newFileCount += 1
         End While
 
-        Dim sw As New System.IO.StreamWriter(tfil, False)
-        Dim sr As New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
-        Dim tr As New System.IO.StreamReader(stmp, System.Text.Encoding.Default)
+        Dim sw As System.IO.StreamWriter = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
+        Dim tr As System.IO.StreamReader = Nothing
 
         Try
+            sw = New System.IO.StreamWriter(tfil, False)
+            sr = New System.IO.StreamReader(sfil, System.Text.Encoding.Default)
+            tr = New System.IO.StreamReader(stmp, System.Text.Encoding.Default)
             While sr.Peek() >= 0
                 Dim str As String
                 str = sr.ReadLine()
@@ -760,11 +773,13 @@ Public Class Form1
 
             sr.Close()
             sw.Close()
+            tr.Close()
             File_Open_as_NotePad(tfil)
 
         Catch ex As Exception
-            sr.Close()
-            sw.Close()
+            sr?.Close()
+            sw?.Close()
+            tr?.Close()
             MessageBox.Show("データに問題があります。", "変換エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
