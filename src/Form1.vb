@@ -14,7 +14,6 @@ Public Class Form1
 
         ' Only the first dropped file is used and any others are ignored.
         Dim fileNames() As String = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
-        Dim textBox As TextBox = CType(sender, TextBox)
 
         If sender.Equals(TextBox1) Then
             ' This replaces the placeholder text and turns the box black, as GotFocus does.
@@ -786,8 +785,6 @@ Public Class Form1
     Private Sub TextBox1_GotFocus(sender As Object, e As EventArgs) Handles TextBox1.GotFocus, TextBox2.GotFocus
         ' テキストボックスがフォーカスを受け取るイベント
 
-        Dim textBox As TextBox = CType(sender, TextBox)
-
         ' メッセージが表示されている場合にクリア
         If sender.Equals(TextBox1) Then
             ' The box is cleared only while it still holds the placeholder, so a path the user
@@ -806,8 +803,6 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox1_LostFocus(sender As Object, e As EventArgs) Handles TextBox1.LostFocus, TextBox2.LostFocus
-
-        Dim textBox As TextBox = CType(sender, TextBox)
 
         ' テキストボックスが空の場合にメッセージを再設定
         If sender.Equals(TextBox1) Then
@@ -828,7 +823,6 @@ Public Class Form1
     ' 開くボタンをクリック ============================================================
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click, Button8.Click
 
-        Dim button As Button = CType(sender, Button)
         Dim rfile As String = ""
 
         If sender.Equals(Button7) Then
