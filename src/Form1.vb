@@ -203,10 +203,8 @@ Public Class Form1
                             sy = Math.Round(txt_num, 3)
                             j = 0
                         ElseIf j = 3 Then
-                            Math.Round(txt_num, 3)
                             j = 0
                         ElseIf j = 4 Then
-                            Math.Round(txt_num, 3)
                             j = 0
                             ' The first "#" drops a leading zero, so 0.5 is written as ".500".
                             sw.WriteLine("G00X" + sx.ToString("#.##0") + "Y" + sy.ToString("#.##0"))
@@ -307,7 +305,6 @@ Public Class Form1
                             sy = Math.Round(txt_num, 3)
                             j = 0
                         ElseIf j = 3 Then
-                            Math.Round(txt_num, 3)
                             j = 0
                             sw.WriteLine("G00X" + sx.ToString("#.##0") + "Y" + sy.ToString("#.##0"))
                             sw.WriteLine("M98P0101")
@@ -431,7 +428,6 @@ Public Class Form1
                             sy(data_mx) = Math.Round(txt_num, 3)
                             j = 0
                         ElseIf j = 3 Then
-                            Math.Round(txt_num, 3)
                             j = 0
                             ' data_mx counts the complete points, and a point is complete only
                             ' after its group 30 value.
@@ -585,7 +581,6 @@ Public Class Form1
                             sy = Math.Round(txt_num, 3)
                             j = 0
                         ElseIf j = 3 Then
-                            Math.Round(txt_num, 3)
                             j = 0
                             ' "#.#0" always gives two decimals, so 12.3 is written as "12.30".
                             sw.WriteLine("X：" + sx.ToString("#.#0") + "　Y：" + sy.ToString("#.#0"))
