@@ -618,11 +618,11 @@ Public Class Form1
         Dim txt_num As Double
 
         ' These arrays hold indexes 0 to 100. Template slots with no matching point read as 0.
-        Dim KoS(100) As Double
+        Dim KoX(100) As Double
         Dim KoY(100) As Double
         Dim KoZ(100) As Double
         For i = 0 To 99
-            KoS(i) = 0
+            KoX(i) = 0
             KoY(i) = 0
             KoZ(i) = 0
         Next
@@ -695,7 +695,7 @@ Public Class Form1
                         If j = 1 Then
                             ' X, Y and Z each keep their own count. With one value of each per
                             ' POINT the counts stay equal, and index i holds the i-th point.
-                            KoS(m) = Math.Round(txt_num, 3)
+                            KoX(m) = Math.Round(txt_num, 3)
                             m += 1
                             j = 0
                         ElseIf j = 2 Then
@@ -730,7 +730,7 @@ Public Class Form1
                 Dim parts As String() = sLine.Split("{"c, "}"c)
                 ' Splitting on both braces drops them and leaves placeholders as separate parts.
                 ' For example "G00{X,2}{Y,2}" becomes "G00", "X,2", "", "Y,2", "", which turns
-                ' into "G00" followed by KoS(1) and KoY(1).
+                ' into "G00" followed by KoX(1) and KoY(1).
                 If parts.Length > 1 Then
                     For Each part As String In parts
                         Console.WriteLine(part)
@@ -741,7 +741,7 @@ Public Class Form1
                                 ' such as "1.5" gives "0.5", which Integer.Parse rejects. Index 0
                                 ' gives -1, and both of those errors end in the Catch.
                                 index = Integer.Parse(CStr(CDbl(components(1)) - 1))
-                                convertedLine += KoS(index).ToString()
+                                convertedLine += KoX(index).ToString()
                             ElseIf (components(0) = "Y" Or components(0) = "y") Then
                                 index = Integer.Parse(CStr(CDbl(components(1)) - 1))
                                 convertedLine += KoY(index).ToString()
